@@ -207,4 +207,41 @@ Partial Public Class Connect
 
     End Sub
 
+    'Crea la barra DigiGenBar con sus dos botones; indice -1 es el explorer, otro valor la posición en oOpenMail
+    Private Sub CrearBarraDigiGen(ByVal oBarra As CommandBars, ByRef btnDigiGen As CommandBarButton, ByRef btnGuardarMensajes As CommandBarButton, ByVal indice As Integer)
+        oBarraDigiGen = oBarra.Add("DigiGenBar", MsoBarPosition.msoBarTop, False, True)
+        oBarraDigiGen.Visible = True
+        btnDigiGen = CType(oBarraDigiGen.Controls.Add(MsoControlType.msoControlButton, , , , True), CommandBarButton)
+        btnDigiGen.Caption = "DigiGen"
+        btnDigiGen.Tag = "DigiGen" & indice
+        btnDigiGen.DescriptionText = indice
+        btnDigiGen.Style = MsoButtonStyle.msoButtonIconAndCaption
+        AddHandler btnDigiGen.Click, AddressOf DigiGen_Click
+        btnGuardarMensajes = CType(oBarraDigiGen.Controls.Add(MsoControlType.msoControlButton, , , , True), CommandBarButton)
+        btnGuardarMensajes.Caption = "Guardar mensajes"
+        btnGuardarMensajes.Tag = "GuardarMensajes" & indice
+        btnGuardarMensajes.DescriptionText = indice
+        btnGuardarMensajes.Style = MsoButtonStyle.msoButtonIconAndCaption
+        AddHandler btnGuardarMensajes.Click, AddressOf Mensajes_click
+        Try
+            btnDigiGen.Picture = Imagetopicture.ImageToIPicture(My.Resources.digigen_rojo24)
+            btnDigiGen.Mask = Imagetopicture.ImageToIPicture(My.Resources.mascar24)
+            btnGuardarMensajes.Picture = Imagetopicture.ImageToIPicture(My.Resources.mail1)
+            btnGuardarMensajes.Mask = Imagetopicture.ImageToIPicture(My.Resources.mailmask)
+        Catch
+        End Try
+    End Sub
+
+    'Al abrir un mensaje se guarda su inspector y se controlan sus eventos Open y Close
+    Private Sub oAppInspectors_NewInspector(ByVal Inspector As Outlook.Inspector) Handles oAppInspectors.NewInspector
+        If TypeOf Inspector.CurrentItem Is Outlook.MailItem Then
+            oMailInspector = Inspector
+            iteradorMail = iteradorMail + 1
+            ReDim Preserve oOpenMail(iteradorMail - 1)
+            oOpenMail(iteradorMail - 1) = CType(Inspector.CurrentItem, Outlook.MailItem)
+            AddHandler CType(oOpenMail(iteradorMail - 1), Outlook.ItemEvents_10_Event).Open, AddressOf oOpenMail_Open
+            AddHandler CType(oOpenMail(iteradorMail - 1), Outlook.ItemEvents_10_Event).Close, AddressOf oOpenMail_Close
+        End If
+    End Sub
+
 End Class

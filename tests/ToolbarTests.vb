@@ -7,13 +7,13 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub LoadingPutsTheBarOnTheExplorer()
-        Dim session As New Session("Uno:a.txt")
+        Dim session As New Session("Alfa:a.txt")
         Assert.Equal("DigiGen=-1|Guardar mensajes=-1", Captions(session.Explorer.CommandBars("DigiGenBar")))
     End Sub
 
     <Fact>
     Public Sub OpeningAMessagePutsTheBarOnItsWindowAndClosingTakesItAway()
-        Dim session As New Session("Uno:a.txt", "Dos:b.txt")
+        Dim session As New Session("Alfa:a.txt", "Beta:b.txt")
         session.Item(1).Display()
         session.Item(2).Display()
         Dim inspector = session.Item(2).GetInspector

@@ -132,6 +132,25 @@ Public Class AttachmentTests
     End Sub
 
     <Fact>
+    Public Sub HelpOpensTheShippedHelpFileInTheViewer()
+        Using session As New Session("Alfa:a.txt")
+            Dim viewer As String = Path.Combine(session.Folder, "viewer")
+            Dim recorded As String = Path.Combine(session.Folder, "argument")
+            File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & recorded & ".part' && mv '" & recorded & ".part' '" & recorded & "'" & vbLf)
+            Process.Start("chmod", "+x " & viewer).WaitForExit()
+            Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", viewer)
+            Click(OpenForm(session, {1}), "AxCommandButton1")
+            Dim waited As Stopwatch = Stopwatch.StartNew()
+            While Not File.Exists(recorded) AndAlso waited.ElapsedMilliseconds < 10000
+                Threading.Thread.Sleep(50)
+            End While
+            Dim helpFile As String = File.ReadAllText(recorded)
+            Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(FrmSeleMail).Assembly.Location), "Ayuda", "outlook.chm"), helpFile)
+            Assert.True(File.Exists(helpFile))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CogerAdjuntoMapsEachListPositionToItsAttachment()
         Using session As New Session("Alfa:a1,a2,a3", "Beta:", "Delta:d1", "Gamma:g1,g2")
             session.Select(1, 2, 3, 4)

@@ -211,17 +211,9 @@ Partial Public Class Connect
     Private Sub CrearBarraDigiGen(ByVal oBarra As CommandBars, ByRef btnDigiGen As CommandBarButton, ByRef btnGuardarMensajes As CommandBarButton, ByVal indice As Integer)
         oBarraDigiGen = oBarra.Add("DigiGenBar", MsoBarPosition.msoBarTop, False, True)
         oBarraDigiGen.Visible = True
-        btnDigiGen = CType(oBarraDigiGen.Controls.Add(MsoControlType.msoControlButton, , , , True), CommandBarButton)
-        btnDigiGen.Caption = "DigiGen"
-        btnDigiGen.Tag = "DigiGen" & indice
-        btnDigiGen.DescriptionText = indice
-        btnDigiGen.Style = MsoButtonStyle.msoButtonIconAndCaption
+        btnDigiGen = CrearBoton("DigiGen", indice)
         AddHandler btnDigiGen.Click, AddressOf DigiGen_Click
-        btnGuardarMensajes = CType(oBarraDigiGen.Controls.Add(MsoControlType.msoControlButton, , , , True), CommandBarButton)
-        btnGuardarMensajes.Caption = "Guardar mensajes"
-        btnGuardarMensajes.Tag = "GuardarMensajes" & indice
-        btnGuardarMensajes.DescriptionText = indice
-        btnGuardarMensajes.Style = MsoButtonStyle.msoButtonIconAndCaption
+        btnGuardarMensajes = CrearBoton("Guardar mensajes", indice)
         AddHandler btnGuardarMensajes.Click, AddressOf Mensajes_click
         Try
             btnDigiGen.Picture = Imagetopicture.ImageToIPicture(My.Resources.digigen_rojo24)
@@ -231,6 +223,16 @@ Partial Public Class Connect
         Catch
         End Try
     End Sub
+
+    'Añade a la barra DigiGen un botón con su título; su DescriptionText guarda el indice
+    Private Function CrearBoton(ByVal titulo As String, ByVal indice As Integer) As CommandBarButton
+        Dim boton As CommandBarButton = CType(oBarraDigiGen.Controls.Add(MsoControlType.msoControlButton, , , , True), CommandBarButton)
+        boton.Caption = titulo
+        boton.Tag = titulo & indice
+        boton.DescriptionText = indice
+        boton.Style = MsoButtonStyle.msoButtonIconAndCaption
+        Return boton
+    End Function
 
     'Al abrir un mensaje se guarda su inspector y se controlan sus eventos Open y Close
     Private Sub oAppInspectors_NewInspector(ByVal Inspector As Outlook.Inspector) Handles oAppInspectors.NewInspector

@@ -18,15 +18,12 @@ Namespace Microsoft.Office.Core
         Implements IEnumerable
         Private ReadOnly bars As New List(Of CommandBar)
 
-        ''' <summary>A bar by its name or by its 1-based position.</summary>
+        ''' <summary>A bar by its name.</summary>
         Default Public ReadOnly Property Item(ByVal Index As Object) As CommandBar
             Get
-                If TypeOf Index Is String Then
-                    Dim bar As CommandBar = bars.Find(Function(b) b.Name = CStr(Index))
-                    If bar Is Nothing Then Throw New ArgumentException("No command bar named " & CStr(Index))
-                    Return bar
-                End If
-                Return bars(CInt(Index) - 1)
+                Dim bar As CommandBar = bars.Find(Function(b) b.Name = CStr(Index))
+                If bar Is Nothing Then Throw New ArgumentException("No command bar named " & CStr(Index))
+                Return bar
             End Get
         End Property
 

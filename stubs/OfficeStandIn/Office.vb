@@ -44,7 +44,7 @@ Namespace Microsoft.Office.Core
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return bars.ToList().GetEnumerator()
+            Return bars.GetEnumerator()
         End Function
     End Class
 

@@ -2,6 +2,7 @@
 ' host program and is not on these machines: this plain replacement holds only the members that the
 ' add-in and the stand-in host call, over a folder of messages on disk. Each subfolder is one mail
 ' item, whose Subject is the subfolder's name and whose attachments are its files, in name order.
+' A folder inside it is an embedded object attachment, whose file name Outlook can't give.
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Text
@@ -122,6 +123,13 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Public ReadOnly Property FileName As String
             Get
+                If Directory.Exists(source) Then Throw New COMException("An embedded object has no file name.")
+                Return Path.GetFileName(source)
+            End Get
+        End Property
+
+        Public ReadOnly Property DisplayName As String
+            Get
                 Return Path.GetFileName(source)
             End Get
         End Property
@@ -148,7 +156,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Friend Sub New(ByVal folder As String, ByVal inspectors As Inspectors)
             inspectorList = inspectors
             Subject = Path.GetFileName(folder)
-            For Each file As String In Directory.GetFiles(folder).OrderBy(Function(name) name, StringComparer.Ordinal)
+            For Each file As String In Directory.GetFileSystemEntries(folder).OrderBy(Function(name) name, StringComparer.Ordinal)
                 Attachments.List.Add(New Attachment(file))
             Next
         End Sub
@@ -191,7 +199,7 @@ Namespace Microsoft.Office.Interop.Outlook
             If format <> OlSaveAsType.olTXT Then text.AppendLine("Format: " & format.ToString())
             text.AppendLine("Subject: " & Subject)
             For Each attachment As Attachment In Attachments
-                text.AppendLine("Attachment: " & attachment.FileName)
+                text.AppendLine("Attachment: " & attachment.DisplayName)
             Next
             File.WriteAllText(Path, text.ToString())
         End Sub

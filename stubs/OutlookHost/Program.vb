@@ -66,7 +66,7 @@ Module Program
     Private Function InspectorWindow(ByVal item As Outlook.MailItem) As Form
         Dim list As New ListBox
         For Each attachment As Outlook.Attachment In item.Attachments
-            list.Items.Add(attachment.FileName)
+            list.Items.Add(attachment.DisplayName)
         Next
         Dim form As Form = Window(item.Subject & " - Mensaje", list, item.GetInspector.CommandBars)
         form.Controls.Add(New Label With {.Text = "Asunto: " & item.Subject, .Dock = DockStyle.Top})

@@ -43,6 +43,8 @@ Public Class FrmSeleMail
                         ListBox1.Items.Add(adjunto.FileName)
                     Catch ex As Exception
                         MsgBox(ex.Message)
+                        ' It keeps its row, as corresponde and restar count it.
+                        ListBox1.Items.Add(adjunto.DisplayName)
                     End Try
                 Next
             Next
@@ -91,11 +93,13 @@ Public Class FrmSeleMail
             For Each adjunto As Outlook.Attachment In adjuntos
                 Try
                     ListBox1.Items.Add(adjunto.FileName)
-                    corresponde(contAdj) = 1
-                    contAdj = contAdj + 1
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                    ' It keeps its row, as CogerAdjunto resolves rows by position.
+                    ListBox1.Items.Add(adjunto.DisplayName)
                 End Try
+                corresponde(contAdj) = 1
+                contAdj = contAdj + 1
             Next
         End If
         Return

@@ -79,6 +79,22 @@ Public Class AttachmentTests
     End Sub
 
     <Fact>
+    Public Sub AnAttachmentWithNoFileNameKeepsItsRowSoLaterRowsGetTheirOwnAttachment()
+        Using session As New Session("Alfa:a.txt,grafico/,x.txt"), dialogs As New Dialogs
+            Dim form As FrmSeleMail = OpenForm(session, {1}, 2)
+            Assert.Equal("a.txt|grafico|x.txt", Names(List(form)))
+            Click(form, "cmdigigen")
+            Assert.Equal({"x.txt"}, session.Stored("Procesados"))
+            Click(form, "cmsalir")
+            session.Item(1).Display()
+            session.Item(1).GetInspector.CommandBars("DigiGenBar").Controls(1).Execute()
+            List(Session.SelectionForm()).SetSelected(2, True)
+            Click(Session.SelectionForm(), "cmenviar")
+            Assert.Equal({"x.txt"}, session.Stored("SinProcesar"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectAllClearAndExit()
         Using session As New Session("Alfa:a.txt,b.txt", "Beta:c.txt")
             Dim form As FrmSeleMail = OpenForm(session, {1, 2})

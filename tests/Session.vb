@@ -14,14 +14,18 @@ Friend Class Session
     Public ReadOnly Application As Outlook.Application
     Public ReadOnly AddIn As Extensibility.IDTExtensibility2
 
-    ''' <summary>Each message is "subject:attachment,attachment".</summary>
+    ''' <summary>Each message is "subject:attachment,attachment"; a name ending in / is an embedded object.</summary>
     Public Sub New(ParamArray messages() As String)
         Environment.SetEnvironmentVariable("DIGIGEN_HOME", Home)
         For Each message As String In messages
             Dim parts() As String = message.Split(":"c)
             Directory.CreateDirectory(Path.Combine(Folder, parts(0)))
             For Each name As String In parts(1).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
-                File.WriteAllText(Path.Combine(Folder, parts(0), name), "contenido de " & name)
+                If name.EndsWith("/") Then
+                    Directory.CreateDirectory(Path.Combine(Folder, parts(0), name))
+                Else
+                    File.WriteAllText(Path.Combine(Folder, parts(0), name), "contenido de " & name)
+                End If
             Next
         Next
         Application = New Outlook.Application(Folder)

@@ -42,7 +42,7 @@ Partial Public Class Connect
 
 
         Catch exError As Exception
-
+            MsgBox(exError.ToString)
         End Try
     End Sub
 
@@ -140,11 +140,11 @@ Partial Public Class Connect
 
     Public Sub Mensajes_click(ByVal button As CommandBarButton, ByRef cancel As Boolean)
         Try
+            Dim objDigiGen As Object = Nothing
             Try
-                Dim objDigiGen As Object
-                ' CreateObject fails when the capture application's class is not registered. That
-                ' error, and every other error in this block, ends at the installation message
-                ' below.
+                ' CreateObject fails when the capture application's class is not registered. Only
+                ' that error, which leaves objDigiGen empty, ends at the installation message
+                ' below; any other goes on to the outer handler.
                 objDigiGen = CreateObject("ObmezaDigiGen.ClsEscanDigiGen")
                 If button.DescriptionText = -1 Then
                     If Not M_Digigen_Outlook.HaSeleccionadoMensaje Then
@@ -167,8 +167,8 @@ Partial Public Class Connect
                     If button.DescriptionText = -1 Then
                         'Si debemos coger los mensajes seleccionados
                         Dim colMensajes As Collection = M_Digigen_Outlook.ObtenerMensajes(bGuarFormato)
-                        ' An empty collection sends nothing to the capture application.
-                        If colMensajes.Count > 0 Then
+                        ' No collection, or an empty one, sends nothing to the capture application.
+                        If colMensajes IsNot Nothing AndAlso colMensajes.Count > 0 Then
                             For Each filePath As String In colMensajes
                                 objDigiGen.ProcesarArchivoDigiGen(filePath, False, True, True, False)
                             Next
@@ -189,7 +189,7 @@ Partial Public Class Connect
                             sExt = ".txt"
                         End If
                         'Generamos el nombre del archivo temporal
-                        Dim nombreArchivo As String = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(Path.GetTempFileName()) & sExt)
+                        Dim nombreArchivo As String = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(Path.GetRandomFileName()) & sExt)
                         ' The open message is written to disk first, because the capture
                         ' application receives a file path, not the item.
                         oOpenMail(button.DescriptionText).SaveAs(nombreArchivo, iFormat)
@@ -197,7 +197,7 @@ Partial Public Class Connect
                     End If
                 End If
 
-            Catch bde As Exception
+            Catch bde As Exception When objDigiGen Is Nothing
                 MessageBox.Show("No tiene instalado DigiGen", "Error de instalación", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
 

@@ -228,9 +228,9 @@ Public Function ObtenerMensajes(ByVal GuardarMSG As Boolean) As Collection
                     OOlFormat = Outlook.OlSaveAsType.olTXT
                     ext = ".txt"
                 End If
-                ' GetTempFileName creates an empty .tmp file in the temp folder. Only its unique
-                ' base name is reused, with .msg or .txt in its place.
-                nFile = System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetTempFileName)
+                ' GetRandomFileName gives a random base name and creates no file; the saved
+                ' message takes it, with .msg or .txt.
+                nFile = System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetRandomFileName)
                 nFile = IO.Path.Combine(System.IO.Path.GetTempPath(), nFile & ext)
 
                 SelItem.SaveAs(nFile, OOlFormat)

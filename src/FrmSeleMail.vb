@@ -110,24 +110,28 @@ Public Class FrmSeleMail
     End Sub
     'Procesar archivos
     Private Sub cmdigigen_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdigigen.ClickEvent
-        Dim Digigen As Object = CreateObject("NtnDigiGen.ClsEscanDigiGen")
-        If ListBox1.SelectedItems.Count = 0 Then
-            MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
-            Return
-        End If
-        For Each indice As Integer In ListBox1.SelectedIndices
-            Dim FichAdj As Outlook.Attachment = CogerAdjunto(indice)
-            ' GetFileName drops any directory part of the attachment name, so the copy lands
-            ' directly in the temp folder.
-            Dim RutaCompleta As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileName(FichAdj.FileName))
-            FichAdj.SaveAsFile(RutaCompleta)
-            Digigen.ProcesarArchivoDigiGen(RutaCompleta, False, True, True, False)
-        Next
+        Try
+            Dim Digigen As Object = CreateObject("NtnDigiGen.ClsEscanDigiGen")
+            If ListBox1.SelectedItems.Count = 0 Then
+                MsgBox("No hay archivos seleccionados. Seleccione uno o varios archivos", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
+                Return
+            End If
+            For Each indice As Integer In ListBox1.SelectedIndices
+                Dim FichAdj As Outlook.Attachment = CogerAdjunto(indice)
+                ' GetFileName drops any directory part of the attachment name, so the copy lands
+                ' directly in the temp folder.
+                Dim RutaCompleta As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileName(FichAdj.FileName))
+                FichAdj.SaveAsFile(RutaCompleta)
+                Digigen.ProcesarArchivoDigiGen(RutaCompleta, False, True, True, False)
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
     End Sub
     'Enviar correos a carpeta
     Private Sub cmenviar_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmenviar.ClickEvent
-        Dim Opc As Object = CreateObject("NtnDigiGen.ClsOpcDigiGen")
         Try
+            Dim Opc As Object = CreateObject("NtnDigiGen.ClsOpcDigiGen")
             'Compruebo que hay elementos seleccionados
             Dim CarpetaSinProcesar As String = Opc.GetCarpetaSinProcesarNtn
             If ListBox1.SelectedItems.Count = 0 Then

@@ -81,8 +81,12 @@ Public Class AttachmentTests
     <Fact>
     Public Sub AnAttachmentWithNoFileNameKeepsItsRowSoLaterRowsGetTheirOwnAttachment()
         Using session As New Session("Alfa:a.txt,grafico/,x.txt"), dialogs As New Dialogs
-            Dim form As FrmSeleMail = OpenForm(session, {1}, 2)
+            Dim form As FrmSeleMail = OpenForm(session, {1}, 1)
             Assert.Equal("a.txt|grafico|x.txt", Names(List(form)))
+            Click(form, "cmdigigen")
+            Assert.Null(session.Stored("Procesados"))
+            List(form).SetSelected(1, False)
+            List(form).SetSelected(2, True)
             Click(form, "cmdigigen")
             Assert.Equal({"x.txt"}, session.Stored("Procesados"))
             Click(form, "cmsalir")

@@ -61,8 +61,8 @@ Module M_Digigen_Outlook
     Public Const olSyncObjects As Integer = 73
     Public Const olSelection As Integer = 74
     Public Const olLink As Integer = 75
-    Public Const PublicConstolLinks As Integer = 76
-    Public Const PublicConstolSearch As Integer = 77
+    Public Const olLinks As Integer = 76
+    Public Const olSearch As Integer = 77
     Public Const olResults As Integer = 78
     Public Const olViews As Integer = 79
     Public Const olView As Integer = 80

@@ -150,22 +150,22 @@ Public Class FrmSeleMail
         End Try
     End Sub
     'Seleccionar todos
-    Private Sub cmseleccionar_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmseleccionar.ClickEvent
+    Private Sub cmseleccionar_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmseleccionar.ClickEvent
         For i As Integer = 0 To ListBox1.Items.Count - 1
             ListBox1.SetSelected(i, True)
         Next
         cmdigigen.Focus()
     End Sub
     'Quitar la selección
-    Private Sub AxCommandButton1_Enter_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdeseleccionar.ClickEvent
+    Private Sub cmdeseleccionar_ClickEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdeseleccionar.ClickEvent
         ListBox1.ClearSelected()
     End Sub
     'Salir
-    Private Sub cmsalir_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsalir.ClickEvent
+    Private Sub cmsalir_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsalir.ClickEvent
         Me.Close()
     End Sub
     'Ayuda
-    Private Sub AxCommandButton1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AxCommandButton1.ClickEvent
+    Private Sub AxCommandButton1_ClickEvent(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AxCommandButton1.ClickEvent
         Try
             ' The help file is looked up under the add-in's folder; any failure to open it is
             ' ignored.
@@ -173,7 +173,7 @@ Public Class FrmSeleMail
         Catch
         End Try
     End Sub
-    Private Sub AxCommandButton1_Enter_2(ByVal sender As Object, ByVal e As System.EventArgs) Handles AxCommandButton1.Enter
+    Private Sub AxCommandButton1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles AxCommandButton1.Enter
 
     End Sub
 End Class

@@ -72,7 +72,6 @@ Public Class FrmSeleMail
             ' With no attachment collection, the form closes itself.
             Close()
         End If
-        Return
     End Sub
 
     Public Sub New(ByVal adjuntos As Outlook.Attachments)
@@ -102,7 +101,6 @@ Public Class FrmSeleMail
                 contAdj = contAdj + 1
             Next
         End If
-        Return
     End Sub
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
@@ -146,7 +144,6 @@ Public Class FrmSeleMail
             MsgBox("Los archivos han sido enviados a la carpeta de Expedientes sin Procesar. Para poder procesarlos en otro momento deberá de recoger desde archivo en DigiGen.", MsgBoxStyle.Information, "Complemento DigiGen para Microsoft Outlook")
         Catch ex As Exception
             MessageBox.Show(ex.Message)
-            Exit Sub
         End Try
     End Sub
     'Seleccionar todos

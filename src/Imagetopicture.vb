@@ -16,12 +16,10 @@ Public Class Imagetopicture
 
     Public Shared Function ImageToIPicture(ByVal Image As System.Drawing.Image) As _
     stdole.IPictureDisp
-        Dim ipic As stdole.IPictureDisp = CType(GetIPictureFromPicture(Image), stdole.IPictureDisp)
-        Return ipic
+        Return CType(GetIPictureFromPicture(Image), stdole.IPictureDisp)
     End Function
 
     Public Shared Function IPictureToImage(ByVal Image As stdole.IPictureDisp) As System.Drawing.Image
-        Dim pic As System.Drawing.Image = GetPictureFromIPicture(Image)
-        Return pic
+        Return GetPictureFromIPicture(Image)
     End Function
 End Class

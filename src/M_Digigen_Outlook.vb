@@ -85,11 +85,11 @@ Module M_Digigen_Outlook
 
 Public Sub EnviarDigiGen(ByVal vcopiar As Boolean)
 Try
-      Dim ListAttach As New Collection, item As Object
-    Dim eAtach As Object, DigiGenObj As Object
+      Dim ListAttach As Collection, item As Object
+    Dim DigiGenObj As Object
     ListAttach = ObtenerListaAdjuntos()
     ' Nothing means the user has already been told why.
-    If IsNothing(ListAttach) = True Then Exit Sub
+    If ListAttach Is Nothing Then Exit Sub
     ' Late binding by ProgID. A failure here is treated as the application not being installed.
     Try
         DigiGenObj = CreateObject("ObmezaDigiGen.ClsEscanDigiGen")
@@ -122,7 +122,6 @@ Public Sub EnviarDigiGenSinProcesar()
         If carpetasalida = "" Then Exit Sub
 
         Dim app As Outlook.Application
-        Dim objItem As Outlook.ItemEvents_10_Event
         app = New Outlook.Application
         Dim Folder As Outlook.MAPIFolder = app.ActiveExplorer.CurrentFolder
 
@@ -190,14 +189,13 @@ Public Function ObtenerListaAdjuntos() As Collection
 End Function
 Public Function HaSeleccionadoMensaje() As Boolean
     Dim app As Outlook.Application = New Outlook.Application
-    Dim SelItem As Outlook.MailItem
     Try
 
 
         Dim Folder As Outlook.MAPIFolder = app.ActiveExplorer.CurrentFolder
         ' Any selected item counts, mail or not. Any error, such as no active explorer, gives
         ' False.
-        If Folder.GetExplorer.Selection.Count > 0 Then Return True Else Return False
+        Return Folder.GetExplorer.Selection.Count > 0
    Catch ex As Exception
         Return False
     End Try

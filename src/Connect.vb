@@ -105,7 +105,7 @@ Partial Public Class Connect
     Private Sub oMailInspector_Close() Handles oMailInspector.Close
         Try
             ' This releases only the mail in the last slot, the one for iteradorMail - 1.
-            Runtime.InteropServices.Marshal.ReleaseComObject(oOpenMail(iteradorMail - 1))
+            Marshal.ReleaseComObject(oOpenMail(iteradorMail - 1))
         Finally
             GC.Collect()
             GC.WaitForPendingFinalizers()
@@ -132,8 +132,6 @@ Partial Public Class Connect
             'Añadimos archivos al formulario
         Catch ex As Exception
             MsgBox(ex.ToString)
-        Finally
-
         End Try
 
     End Sub

@@ -195,7 +195,7 @@ Partial Public Class Connect
                     End If
                 End If
 
-            Catch bde As Exception When objDigiGen Is Nothing
+            Catch ex As Exception When objDigiGen Is Nothing
                 MessageBox.Show("No tiene instalado DigiGen", "Error de instalación", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
 

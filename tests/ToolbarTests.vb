@@ -7,19 +7,21 @@ Public Class ToolbarTests
 
     <Fact>
     Public Sub LoadingPutsTheBarOnTheExplorer()
-        Dim session As New Session("Alfa:a.txt")
-        Assert.Equal("DigiGen=-1|Guardar mensajes=-1", Captions(session.Explorer.CommandBars("DigiGenBar")))
+        Using session As New Session("Alfa:a.txt")
+            Assert.Equal("DigiGen=-1|Guardar mensajes=-1", Captions(session.Explorer.CommandBars("DigiGenBar")))
+        End Using
     End Sub
 
     <Fact>
     Public Sub OpeningAMessagePutsTheBarOnItsWindowAndClosingTakesItAway()
-        Dim session As New Session("Alfa:a.txt", "Beta:b.txt")
-        session.Item(1).Display()
-        session.Item(2).Display()
-        Dim inspector = session.Item(2).GetInspector
-        Assert.Equal("DigiGen=1|Guardar mensajes=1", Captions(inspector.CommandBars("DigiGenBar")))
-        session.Item(2).Close(Microsoft.Office.Interop.Outlook.OlInspectorClose.olDiscard)
-        Assert.Null(session.Item(2).GetInspector)
-        Assert.Equal(0, inspector.CommandBars.Count)
+        Using session As New Session("Alfa:a.txt", "Beta:b.txt")
+            session.Item(1).Display()
+            session.Item(2).Display()
+            Dim inspector = session.Item(2).GetInspector
+            Assert.Equal("DigiGen=1|Guardar mensajes=1", Captions(inspector.CommandBars("DigiGenBar")))
+            session.Item(2).Close(Microsoft.Office.Interop.Outlook.OlInspectorClose.olDiscard)
+            Assert.Null(session.Item(2).GetInspector)
+            Assert.Equal(0, inspector.CommandBars.Count)
+        End Using
     End Sub
 End Class
